@@ -99,7 +99,7 @@ Friend Class Ui
 
     Public Shared ReadOnly SettingDir As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "/SolvoLia/EBU/Setting/"
 
-    ''' <summary>Writes Settingini.xml as the backup settings dialog does.</summary>
+    ''' <summary>Writes Settingini.xml as the backup settings dialog does, and Option.xml with both choices off.</summary>
     Public Shared Sub SaveSettings(saki As String, stamp As Short, ParamArray moto As String())
         Directory.CreateDirectory(SettingDir)
         Using fs As New FileStream(SettingDir & "Settingini.xml", FileMode.Create)
