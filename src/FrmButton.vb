@@ -273,8 +273,8 @@ Public Class FrmButton
             ' folders. Any exception counts as not writable.
             Try
                 'コピー先に書込みでき、かつフォルダの作成ができるか
-                System.IO.Directory.CreateDirectory(Setting.Sakipath & "ssteptestfolder")
-                System.IO.Directory.Delete(Setting.Sakipath & "ssteptestfolder", True)
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(Setting.Sakipath, "ssteptestfolder"))
+                System.IO.Directory.Delete(System.IO.Path.Combine(Setting.Sakipath, "ssteptestfolder"), True)
             Catch ex As Exception
                 Me.Show()
                 MessageBox.Show("バックアップ先フォルダに書き込みが出来ません。" & ControlChars.CrLf & _
