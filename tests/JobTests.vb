@@ -48,7 +48,11 @@ Public Class JobTests
     Public Sub FirstStartWritesDefaultsAndAsksForTheOptions()
         Dim user As New Ui, label As String = Nothing
         user.Start({},
-                 Sub() Ui.Open(Of frmSetting)().btnNG.PerformClick(),
+                 Sub()
+                     ' As a user does, Cancel waits until the notice that Activated shows is answered.
+                     If user.Boxes.Count = 0 Then Throw New Ui.NotOpen
+                     Ui.Open(Of frmSetting)().btnNG.PerformClick()
+                 End Sub,
                  Sub() Ui.Open(Of frmOption)().btnNG.PerformClick(),
                  Sub() label = Ui.Open(Of FrmButton)().STLabel.Text,
                  AddressOf ClickExit)

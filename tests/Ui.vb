@@ -59,7 +59,8 @@ Friend Class Ui
         Throw New NotOpen
     End Function
 
-    Private Class NotOpen
+    ''' <summary>Thrown by a step whose form or box is not there yet: the step is tried again.</summary>
+    Friend Class NotOpen
         Inherits Exception
     End Class
 
