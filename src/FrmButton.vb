@@ -284,16 +284,21 @@ Public Class FrmButton
 
             '　ドライブの空容量と、ファイルサイズを比較
             '(出力先の空容量をチェック)
-            Dim drive As New System.IO.DriveInfo(Trim(Setting.Sakipath).Substring(0, 1))
-            'ドライブの空き容量（バイト単位）を取得する
-            Dim lngDriveFree As Long = drive.AvailableFreeSpace
+            ' A network share (\\server\share) has no drive letter, so its free space is not checked.
+            Dim lngDriveFree As Long = Long.MaxValue
+            If Not Trim(Setting.Sakipath).StartsWith("\\") Then
+                Dim drive As New System.IO.DriveInfo(Trim(Setting.Sakipath).Substring(0, 1))
+                'ドライブの空き容量（バイト単位）を取得する
+                lngDriveFree = drive.AvailableFreeSpace
+            End If
             Dim lngFileSize As Long = 0
             For intCnt As Integer = 0 To UBound(Setting.MotoPath)
                 '対象がドライブなら
                 If Len(Trim(Setting.MotoPath(intCnt))) < 4 Then
                     Dim DR As New System.IO.DriveInfo(Trim(Setting.MotoPath(intCnt)).Substring(0, 1))
-                    ' A letter with no mounted drive adds nothing to the estimate.
-                    If DR.DriveType <> IO.DriveType.NoRootDirectory Then
+                    ' A drive that is not ready, or a letter with no mounted drive, adds nothing to
+                    ' the estimate.
+                    If DR.IsReady Then
                         'ドライブの全容量から利用可能なサイズを引いて、使っている容量を足しあわせる(ドライブ対象だったら)
                         lngFileSize += DR.TotalSize - DR.AvailableFreeSpace
                     End If
@@ -399,18 +404,18 @@ Public Class FrmButton
 
     ''' <summary>
     ''' Returns the last path segment with a leading "\" so it can be appended straight to
-    ''' rootFolder, e.g. "C:\Users\Docs" gives "\Docs". If no "\" is found after the first
-    ''' character, the result is empty.
+    ''' rootFolder, e.g. "C:\Users\Docs" or "C:\Users\Docs\" gives "\Docs", and the drive root
+    ''' "C:\" gives "\C". If no "\" is found after the first character, the result is empty.
     ''' </summary>
     Private Function FolderName(ByVal strpath As String) As String
         Dim strReturn As String = ""
         '最後尾が'\'の場合は消す
         If strpath.Substring(Len(strpath) - 1, 1) = "\" Then
-            strpath = strpath.Substring(0, Len(strpath) - 2)
+            strpath = strpath.Substring(0, Len(strpath) - 1)
         End If
         'ドライブだけの時は転換する
         If Len(strpath) < 3 Then
-            strReturn = "\" & strpath
+            strReturn = "\" & strpath.Substring(0, 1)
             Return strReturn
         End If
 

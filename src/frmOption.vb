@@ -33,9 +33,12 @@ Public Class frmOption
         fs = New FileStream(xmlpath, FileMode.Open)
 
 
-        obj = CType(serializer.Deserialize(fs), EasyBackUp.EBUOpt)
-        'ファイルを閉じる'
-        fs.Close()
+        Try
+            obj = CType(serializer.Deserialize(fs), EasyBackUp.EBUOpt)
+        Finally
+            'ファイルを閉じる'
+            fs.Close()
+        End Try
 
         ' Any value other than 1 counts as off. AutoBackUp is read only when StartUp is 1;
         ' otherwise the confirm choice shows "しない".
@@ -147,11 +150,13 @@ Public Class frmOption
         'ファイルを開く'
         fsOpt = New System.IO.FileStream(XMLPATH, System.IO.FileMode.Create)
 
-        'シリアル化し、XMLファイルに保存する'
-        XmlSerializer.Serialize(fsOpt, EBUOpt)
-
-        '閉じる'
-        fsOpt.Close()
+        Try
+            'シリアル化し、XMLファイルに保存する'
+            XmlSerializer.Serialize(fsOpt, EBUOpt)
+        Finally
+            '閉じる'
+            fsOpt.Close()
+        End Try
 
         Close()
 

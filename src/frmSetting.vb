@@ -228,9 +228,10 @@ Public Class frmSetting
 
             lstMoto.SelectedIndex = i
 
-            ' The target is rejected when its path contains any source path, ignoring case. For
-            ' example, target D:\Data\Bak with source D:\Data.
-            If txtSaki.Text.ToUpper.IndexOf(lstMoto.SelectedItem.ToString.ToUpper) >= 0 Then
+            ' The target is rejected when it is a source or lies inside one, ignoring case and
+            ' with "/" read as "\". For example, target D:\Data\Bak with source D:\Data, but not
+            ' target D:\Data2.
+            If (txtSaki.Text.ToUpper.Replace("/", "\") & "\").StartsWith(lstMoto.SelectedItem.ToString.ToUpper.Replace("/", "\").TrimEnd("\"c) & "\") Then
                 Me.Show()
                 MessageBox.Show("バックアップ先フォルダとバックアップ元フォルダの指定が不正です。" & vbCrLf & "バックアップ先フォルダがバックアップ元フォルダと同一、もしくはバックアップ元フォルダのサブフォルダです。", My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 lstMoto.Focus()
@@ -323,10 +324,13 @@ Public Class frmSetting
             End If
         Next
 
-        ' Only the first character of the target is used as the drive name, so the target must
-        ' start with a drive letter.
-        Dim sakiDrive As New System.IO.DriveInfo(Trim(txtSaki.Text).Substring(0, 1))
-        Dim sakiFreeSize As Long = sakiDrive.AvailableFreeSpace
+        ' Only the first character of the target is used as the drive name. A network share
+        ' (\\server\share) has no drive letter, so its free space is not checked.
+        Dim sakiFreeSize As Long = Long.MaxValue
+        If Not Trim(txtSaki.Text).StartsWith("\\") Then
+            Dim sakiDrive As New System.IO.DriveInfo(Trim(txtSaki.Text).Substring(0, 1))
+            sakiFreeSize = sakiDrive.AvailableFreeSpace
+        End If
         Dim motoTotalSize As Long = 0
         Dim dirInfo As System.IO.DirectoryInfo
         Dim drvInfo As System.IO.DriveInfo
@@ -343,10 +347,11 @@ Public Class frmSetting
 
             If Len(Trim(lstMoto.SelectedItem.ToString)) < 4 Then 'ドライブの場合
                 drvInfo = New DriveInfo(Trim(lstMoto.SelectedItem.ToString).Substring(0, 1))
-                motoTotalSize = motoTotalSize + drvInfo.TotalSize - drvInfo.AvailableFreeSpace
+                ' A drive that is not ready, or a folder that no longer exists, adds nothing.
+                If drvInfo.IsReady Then motoTotalSize = motoTotalSize + drvInfo.TotalSize - drvInfo.AvailableFreeSpace
             Else                                                 'フォルダの場合
                 dirInfo = New DirectoryInfo(lstMoto.SelectedItem.ToString)
-                motoTotalSize = motoTotalSize + GetDirectorySize(dirInfo)
+                If dirInfo.Exists Then motoTotalSize = motoTotalSize + GetDirectorySize(dirInfo)
             End If
         Next
 

@@ -203,6 +203,23 @@ Public Class JobTests
         Assert.Equal({docs, music}, ini.MotoPath)
     End Sub
 
+    ''' <summary>A share target (\\server\share) has no drive letter, and a listed source may have gone since.</summary>
+    <Fact>
+    Public Sub SettingsSaveAShareTargetAndAMissingSource()
+        Dim docs = Folder("a/Docs"), gone = dir.Replace("/", "\") & "\gone", share = "\" & dest.Replace("/", "\")
+        Ui.SaveSettings(dest, 1, docs, gone)
+        Call New Ui().Run(Sub() Call New frmSetting().ShowDialog(),
+            Sub()
+                With Ui.Open(Of frmSetting)()
+                    .txtSaki.Text = share
+                    .btnOK.PerformClick()
+                End With
+            End Sub)
+        Dim ini = Ui.Load(Of EBUini)("Settingini.xml")
+        Assert.Equal(share, ini.Sakipath)
+        Assert.Equal({docs, gone}, ini.MotoPath)
+    End Sub
+
     ''' <summary>OK with settings that chkData refuses, or Cancel, leaves Settingini.xml as it was.</summary>
     <Theory>
     <InlineData("no destination", "バックアップ先フォルダが指定されていません。")>
