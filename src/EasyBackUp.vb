@@ -17,9 +17,9 @@ Public Module EasyBackUp
     Public ModeNo As Short
 
     '---設定保存パス情報
-    Public Const SettingParh As String = "\SolvoLia\EBU\Setting\"
+    Public Const SettingPath As String = "\SolvoLia\EBU\Setting\"
     ''' <summary>
-    ''' These file paths repeat the SettingParh folder, so a change to that folder must be made in
+    ''' These file paths repeat the SettingPath folder, so a change to that folder must be made in
     ''' all three.
     ''' </summary>
     Public Const Settinginixml As String = "\SolvoLia\EBU\Setting\Settingini.xml"

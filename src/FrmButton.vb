@@ -55,22 +55,22 @@ Public Class FrmButton
         End If
 
         '環境用フォルダの有無チェック
-        Dim di As New System.IO.DirectoryInfo(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\")
+        Dim di As New System.IO.DirectoryInfo(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + SettingPath)
         If di.Exists = False Then
-            System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\")
+            System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + SettingPath)
             ' A missing settings folder or file forces mode 2, overriding the A switch, so options
             ' open on first show.
             ModeNo = 2
         End If
        
         '環境用ファイルの有無チェック
-        If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Settingini.xml") = False Then
+        If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Settinginixml) = False Then
             ' Defaults are written before ReadXml, which opens both files with FileMode.Open and
             ' throws if either is missing.
             tempSettingini()
             ModeNo = 2
         End If
-        If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Option.xml") = False Then
+        If System.IO.File.Exists(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Optionxml) = False Then
             tempOption()
             ModeNo = 2
         End If
@@ -82,13 +82,13 @@ Public Class FrmButton
 
     Private Sub ReadXml()
         '設定・オプションファイルの読み込み
-        Dim settingfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Settingini.xml"
+        Dim settingfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Settinginixml
         Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(EasyBackUp.EBUini))
         Dim fsIni As New System.IO.FileStream(settingfilename, System.IO.FileMode.Open)
         Dim XEBUini As EasyBackUp.EBUini = CType(serializer.Deserialize(fsIni), EasyBackUp.EBUini)
         fsIni.Close()
 
-        Dim optionfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Option.xml"
+        Dim optionfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Optionxml
         Dim serializerOpt As New System.Xml.Serialization.XmlSerializer(GetType(EasyBackUp.EBUOpt))
         Dim fsOpt As New System.IO.FileStream(optionfilename, System.IO.FileMode.Open)
         Dim XEBUOpt As EasyBackUp.EBUOpt = CType(serializerOpt.Deserialize(fsOpt), EasyBackUp.EBUOpt)
@@ -119,7 +119,7 @@ Public Class FrmButton
 
     Private Sub tempOption()
         'オプションの設定ファイル
-        Dim optionfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Option.xml"
+        Dim optionfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Optionxml
 
         'XML化クラスインスタンス
         Dim XEBUOpt As New EasyBackUp.EBUOpt
@@ -138,7 +138,7 @@ Public Class FrmButton
 
     Private Sub tempSettingini()
 
-        Dim settingfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\SolvoLia\EBU\Setting\Settingini.xml"
+        Dim settingfilename As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + Settinginixml
 
         'XML化クラスインスタンス
         Dim XEBUini As New EasyBackUp.EBUini

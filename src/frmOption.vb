@@ -27,7 +27,7 @@ Public Class frmOption
 
         '取得'
 
-        Dim xmlpath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SolvoLia\EBU\Setting\Option.xml"
+        Dim xmlpath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & Optionxml
 
         ' Option.xml must already exist, because FileMode.Open throws if it does not.
         fs = New FileStream(xmlpath, FileMode.Open)
@@ -120,7 +120,7 @@ Public Class frmOption
         Dim fsOpt As System.IO.FileStream
 
         'XMLファイル名'
-        XMLPATH = Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\SolvoLia\EBU\Setting\Option.xml"
+        XMLPATH = Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & Optionxml
         EBUOpt = New EasyBackUp.EBUOpt()
 
         '画面から情報を取る'

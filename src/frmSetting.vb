@@ -149,7 +149,7 @@ Public Class frmSetting
 
         'xml形式で作成する。
         '
-        Setpath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SolvoLia\EBU\Setting\Settingini.xml"
+        Setpath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & Settinginixml
 
         EBUini1 = New EasyBackUp.EBUini
 
@@ -404,7 +404,7 @@ Public Class frmSetting
 
         'xmlファイルから設定情報を読み取る
         '
-        Setpath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SolvoLia\EBU\Setting\Settingini.xml"
+        Setpath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & Settinginixml
 
         serializer = New XmlSerializer(GetType(EasyBackUp.EBUini))
         ' The settings file must exist when the form loads. FileMode.Open throws otherwise.
