@@ -250,7 +250,6 @@ Public Class FrmButton
     Private Function mainProc() As Boolean
 
         Try
-            Dim blnTemp As Boolean = False
             '自動起動で、設定がされていたら問い合わせる
             If ModeNo = 1 And Setting.AutoBackUp = 1 Then
                 ' The confirmation is asked only when started with the A switch and AutoBackUp is
@@ -258,7 +257,7 @@ Public Class FrmButton
                 Dim rtC As Integer = MessageBox.Show("自動バックアップが起動されました。" & ControlChars.CrLf & _
                     "バックアップを実行してもよろしいですか？", My.Application.Info.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If rtC = vbNo Then
-                    Return blnTemp
+                    Return False
                 End If
             End If
 
@@ -267,7 +266,7 @@ Public Class FrmButton
             If diS.Exists = False Then
                 MessageBox.Show("バックアップ先フォルダとして存在しないフォルダパスが指定されています。" & ControlChars.CrLf & _
                     "フォルダパスを変更するかフォルダを作成してください。", My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return blnTemp
+                Return False
             End If
             ' A throwaway folder is created and deleted to prove the destination accepts new
             ' folders. Any exception counts as not writable.
@@ -279,7 +278,7 @@ Public Class FrmButton
                 Me.Show()
                 MessageBox.Show("バックアップ先フォルダに書き込みが出来ません。" & ControlChars.CrLf & _
                     "フォルダパス・書き込み権限を確認してください。", My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return blnTemp
+                Return False
             End Try
 
             '　ドライブの空容量と、ファイルサイズを比較
@@ -318,7 +317,7 @@ Public Class FrmButton
                 Me.Show()
                 MessageBox.Show("バックアップ先に指定されているドライブに十分な空容量がありません。" & ControlChars.CrLf & _
                     "バックアップは実行されません。", My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return blnTemp
+                Return False
             End If
 
             'ルートフォルダの名前を決定する
@@ -384,7 +383,7 @@ Public Class FrmButton
                                 '9999回ループしても存在するということは。あきらめる
                                 MessageBox.Show("同じ名前のフォルダが多すぎます。" & ControlChars.CrLf & _
                                     "バックアップは実行されません。", My.Application.Info.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                Return blnTemp
+                                Return False
                             End If
                         Next
                     End If
