@@ -330,7 +330,7 @@ Public Class FrmButton
             End If
             '自動的に名前を変更する場合
             If Setting.MakeSakiPath = 0 Then
-                rootFolder = rootFolder & "_" & getyymmddhhmm()
+                rootFolder = rootFolder & "_" & getyyyymmddhhmm()
             End If
             ' The "_temp" suffix marks an unfinished backup. BtnOK_Click removes it on success and
             ' deletes the folder on failure, so it must stay the last part of the name.
@@ -431,9 +431,9 @@ Public Class FrmButton
     ''' Year formatted with "00" keeps all four digits, so the result is 12 characters: year, month,
     ''' day, hour, minute.
     ''' </summary>
-    Private Function getyymmddhhmm() As String
-        Dim strReturn As String = CStr(0)
-        'yymmddhhmm
+    Private Function getyyyymmddhhmm() As String
+        Dim strReturn As String
+        'yyyymmddhhmm
         strReturn = Format(Date.Now.Year, "00") & Format(Date.Now.Month, "00") & _
             Format(Date.Now.Day, "00") & Format(Date.Now.Hour, "00") & Format(Date.Now.Minute, "00")
         Return strReturn
