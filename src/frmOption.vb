@@ -60,14 +60,14 @@ Public Class frmOption
     End Sub
 
     'スタートアップ登録処理'
-    Private Sub StartUpSetting(ByVal [flg] As Short)
+    Private Sub StartUpSetting(ByVal flg As Short)
 
         'スタートアップに自分自身を設定するレジストリキーを開く'
         Dim regkey As RegistryKey = Registry.CurrentUser.OpenSubKey( _
             "Software\Microsoft\Windows\CurrentVersion\Run", True)
         ' A value of 1 writes the Run entry as the quoted exe path followed by the argument A. Any
         ' other value removes the entry.
-        If [flg] = 1 Then
+        If flg = 1 Then
             'Shift+JISの0x5Cと表示されるバックスラッシュ
             'キー名はアプリケーション名とし、値は実行するファイル'
             regkey.SetValue(My.Application.Info.ProductName, """" & _
