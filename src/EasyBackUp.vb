@@ -18,12 +18,8 @@ Public Module EasyBackUp
 
     '---設定保存パス情報
     Public Const SettingPath As String = "\SolvoLia\EBU\Setting\"
-    ''' <summary>
-    ''' These file paths repeat the SettingPath folder, so a change to that folder must be made in
-    ''' all three.
-    ''' </summary>
-    Public Const Settinginixml As String = "\SolvoLia\EBU\Setting\Settingini.xml"
-    Public Const Optionxml As String = "\SolvoLia\EBU\Setting\Option.xml"
+    Public Const Settinginixml As String = SettingPath & "Settingini.xml"
+    Public Const Optionxml As String = SettingPath & "Option.xml"
 
     ''' <summary>
     ''' フォルダ内のファイルサイズの取得
